@@ -459,7 +459,12 @@ Public Class Form1
     End Sub
 
     Private Sub AnleitungToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AnleitungToolStripMenuItem.Click
-
+        MessageBox.Show("1. Unter COM Port > Einstellungen den Port wählen, an dem das Messgerät hängt." & vbCrLf & _
+                        "2. Sobald das Messgerät erkannt ist, auf Connect klicken." & vbCrLf & _
+                        "3. Unter Optionen den Einstellungswert (0 bis 255) eingeben und mit OK bestätigen." & vbCrLf & _
+                        "4. Abgleich starten. Abbruch bricht den Abgleich ab." & vbCrLf & _
+                        "5. Nach dem Abgleich die Messung starten; die Messwerte werden in Excel geschrieben." & vbCrLf & _
+                        "6. Stop beendet die Messung. Excel zeigt danach die Messwerte und das Diagramm.", "Anleitung", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click

@@ -1,12 +1,13 @@
 using Newtonsoft.Json;
 using System;
+using System.Configuration;
 using System.Text;
 using System.Windows.Forms;
 
 namespace MesLib
 {
     /// <summary>
-    /// One method per MES endpoint, all on a fixed host. Each returns null after a parse failure,
+    /// One method per MES endpoint, all on the host that the appSettings key MesUrl names. Each returns null after a parse failure,
     /// or the parsed envelope, whose state must still be checked for 0.
     /// </summary>
     public class LightArrayMesMethod
@@ -32,6 +33,8 @@ namespace MesLib
         }
         #endregion
 
+        private static readonly string MesUrl = ConfigurationManager.AppSettings["MesUrl"] ?? "http://10.9.0.10:8082";
+
         #region Mes上料
         /// <summary>
         /// 上料信息上传
@@ -41,7 +44,7 @@ namespace MesLib
 
             // Null properties are serialized as JSON nulls, because default settings are used.
             string jsonStr = JsonConvert.SerializeObject(FeedingBody);
-            string url = "http://10.9.0.10:8082/SetLoadMaterial";
+            string url = MesUrl + "/SetLoadMaterial";
             string body = LightArrayMes.Instance.PostWebRequest(url, jsonStr, Encoding.UTF8);
             ReturnType returnType = null;
             try
@@ -61,7 +64,7 @@ namespace MesLib
         public ReturnType SetLoadMaterialByblanking(BlankingType BlankingBody)
         {
             string jsonStr = JsonConvert.SerializeObject(BlankingBody);
-            string url = "http://10.9.0.10:8082/SetLoadMaterialByblanking";
+            string url = MesUrl + "/SetLoadMaterialByblanking";
             string body = LightArrayMes.Instance.PostWebRequest(url, jsonStr, Encoding.UTF8);
             ReturnType returnType = null;
             try
@@ -84,7 +87,7 @@ namespace MesLib
         /// <param name="employee">员工信息</param>
         public ReturnType GetEmployee(string employee)
         {
-            string url = "http://10.9.0.10:8082/Wise/Login/GetEmployee";
+            string url = MesUrl + "/Wise/Login/GetEmployee";
             // The employee string is posted as the body as-is, without serialization, so the
             // caller must supply the exact JSON or text the server expects.
             string body = LightArrayMes.Instance.PostWebRequest(url, employee, Encoding.UTF8);
@@ -104,7 +107,7 @@ namespace MesLib
         //扫描工单
         public ReturnType GetWorkOrderInfr()
         {
-            string url = "http://10.9.0.10:8082/GetWorkOrderInfr";
+            string url = MesUrl + "/GetWorkOrderInfr";
             // A plain GET with no parameters, so the server decides which work order is returned.
             string body = LightArrayMes.Instance.GetWebRequest(url);
             ReturnType returnType = null;
@@ -126,7 +129,7 @@ namespace MesLib
         /// <param name="Workorder">工单</param>
         public ReturnType GetIsBOM(string MatCode, string Workorder)
         {
-            string url = "http://10.9.0.10:8082/GetIsBOM?MatCode=ParamOne&workorder=ParamTwo";
+            string url = MesUrl + "/GetIsBOM?MatCode=ParamOne&workorder=ParamTwo";
             // The values are inserted unescaped. ParamOne is replaced first, so a material code
             // containing "ParamTwo" is itself replaced by the work order in the next step.
             url = url.Replace("ParamOne", MatCode);
@@ -150,7 +153,7 @@ namespace MesLib
         /// <param name="LineCode">线体编码</param>
         public ReturnType GetProductionLine(string LineCode)
         {
-            string url = "http://10.9.0.10:8082/GetProductionLine?LineCode=LineInfo";
+            string url = MesUrl + "/GetProductionLine?LineCode=LineInfo";
             // String.Replace swaps every occurrence of the placeholder. The line code goes in raw,
             // so characters such as & or spaces change the query.
             url=url.Replace("LineInfo", LineCode);
@@ -177,7 +180,7 @@ namespace MesLib
         /// <param name="EquipmentCode">设备编码</param>
         public ReturnType GetEquipmentInfr(string EquipmentCode)
         {
-            string url = "http://10.9.0.10:8082/GetEquipmentInfr?EquipmentCode=EquipmentNum";
+            string url = MesUrl + "/GetEquipmentInfr?EquipmentCode=EquipmentNum";
             // Same raw placeholder substitution, here with the equipment code.
             url = url.Replace("EquipmentNum", EquipmentCode);
             string body = LightArrayMes.Instance.GetWebRequest(url);
@@ -205,7 +208,7 @@ namespace MesLib
         {
             // The pre-checks all share this pattern: the front cover code replaces "Param" in the
             // query and is sent without URL encoding.
-            string url = "http://10.9.0.10:8082/CheckHitscrews?FrontCoverCode=Param";
+            string url = MesUrl + "/CheckHitscrews?FrontCoverCode=Param";
             url = url.Replace("Param", FrontCoverCode);
             string body = LightArrayMes.Instance.GetWebRequest(url);
             ReturnType returnType = null;
@@ -230,7 +233,7 @@ namespace MesLib
             // Screwing upload. It is posted after CheckHitscrews has passed for the same front
             // cover.
             string jsonStr = JsonConvert.SerializeObject(setHitScrewType);
-            string url = "http://10.9.0.10:8082/SetHitscrews";
+            string url = MesUrl + "/SetHitscrews";
             string body = LightArrayMes.Instance.PostWebRequest(url, jsonStr, Encoding.UTF8);
             ReturnType returnType = null;
             try
@@ -254,7 +257,7 @@ namespace MesLib
         public ReturnType CheckAAworkstation(string FrontCoverCode)
         {
             // AA pre-check, using the same substitution as the screwing check.
-            string url = "http://10.9.0.10:8082/CheckAAworkstation?FrontCoverCode=Param";
+            string url = MesUrl + "/CheckAAworkstation?FrontCoverCode=Param";
             url = url.Replace("Param", FrontCoverCode);
             string body = LightArrayMes.Instance.GetWebRequest(url);
             ReturnType returnType = null;
@@ -277,7 +280,7 @@ namespace MesLib
         {
             // AA upload. The IS_OK int travels as a JSON number.
             string jsonStr = JsonConvert.SerializeObject(aADataType);
-            string url = "http://10.9.0.10:8082/SetAAworkstation";
+            string url = MesUrl + "/SetAAworkstation";
             string body = LightArrayMes.Instance.PostWebRequest(url, jsonStr, Encoding.UTF8);
             ReturnType returnType = null;
             try
@@ -302,7 +305,7 @@ namespace MesLib
         public ReturnType CheckThermocuring(string FrontCoverCode)
         {
             // Curing oven pre-check, using the same unescaped substitution.
-            string url = "http://10.9.0.10:8082/CheckThermocuring?FrontCoverCode=Param";
+            string url = MesUrl + "/CheckThermocuring?FrontCoverCode=Param";
             url = url.Replace("Param", FrontCoverCode);
             string body = LightArrayMes.Instance.GetWebRequest(url);
             ReturnType returnType = null;
@@ -325,7 +328,7 @@ namespace MesLib
         {
             // Oven upload. All fields, including IS_OK, travel as strings.
             string jsonStr = JsonConvert.SerializeObject(ovenDataType);
-            string url = "http://10.9.0.10:8082/SetThermocuring";
+            string url = MesUrl + "/SetThermocuring";
             string body = LightArrayMes.Instance.PostWebRequest(url, jsonStr, Encoding.UTF8);
             ReturnType returnType = null;
             try
@@ -350,7 +353,7 @@ namespace MesLib
         public ReturnType CheckUVglue(string FrontCoverCode)
         {
             // UV glue pre-check, using the same unescaped substitution.
-            string url = "http://10.9.0.10:8082/CheckUVglue?FrontCoverCode=Param";
+            string url = MesUrl + "/CheckUVglue?FrontCoverCode=Param";
             url = url.Replace("Param", FrontCoverCode);
             string body = LightArrayMes.Instance.GetWebRequest(url);
             ReturnType returnType = null;
@@ -373,7 +376,7 @@ namespace MesLib
         {
             // UV glue upload. IS_OK is an int, as in the AA upload.
             string jsonStr = JsonConvert.SerializeObject(uvGlueDataType);
-            string url = "http://10.9.0.10:8082/SetUVglue";
+            string url = MesUrl + "/SetUVglue";
             string body = LightArrayMes.Instance.PostWebRequest(url, jsonStr, Encoding.UTF8);
             ReturnType returnType = null;
             try
@@ -399,7 +402,7 @@ namespace MesLib
         {
             // Plasma upload. There is no matching pre-check method; the record is posted directly.
             string jsonStr = JsonConvert.SerializeObject(plasmaType);
-            string url = "http://10.9.0.10:8082/SetPlasmaTest";
+            string url = MesUrl + "/SetPlasmaTest";
             string body = LightArrayMes.Instance.PostWebRequest(url, jsonStr, Encoding.UTF8);
             ReturnType returnType = null;
             try

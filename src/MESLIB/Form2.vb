@@ -1,0 +1,5 @@
+Namespace MESLIB
+Public Class Form2
+
+End Class
+End Namespace
