@@ -35,7 +35,7 @@ Public Class Form1Tests
         For Each Fenster As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If TypeOf Fenster Is MESLIB.Form2 AndAlso Fenster.Visible Then
                 CType(Fenster, MESLIB.Form2).TextBox1.Text = Einstellung
-                Fenster.DialogResult = DialogResult.OK
+                Fenster.DialogResult = If(Einstellung Is Nothing, DialogResult.Cancel, DialogResult.OK)
             ElseIf Fenster.GetType().Name = "MessageBoxForm" Then
                 Dim Text = Fenster.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Meldungen.Add(Fenster.Text & ": " & CStr(Text.GetValue(Fenster)))
@@ -124,6 +124,17 @@ Public Class Form1Tests
                     Einstellen()
                     Assert.Contains("Messgerät übernimmt Einstellung 10", Zeilen())
                     Assert.True(Form.Abgleich.Enabled)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OptionenAbgebrochenSendetNichts()
+        Einstellung = Nothing
+        Starten(Sub()
+                    Verbinden()
+                    Form.Optionen.PerformClick()
+                    Assert.Equal("Messgerät erhält FB", Zeilen().Last())
+                    Assert.False(Form.Abgleich.Enabled)
                 End Sub)
     End Sub
 
