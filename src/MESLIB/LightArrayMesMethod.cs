@@ -7,8 +7,9 @@ using System.Windows.Forms;
 namespace MesLib
 {
     /// <summary>
-    /// One method per MES endpoint, all on the host that the appSettings key MesUrl names. Each returns null after a parse failure,
-    /// or the parsed envelope, whose state must still be checked for 0.
+    /// One method per MES endpoint, all on the host that the appSettings key MesUrl names. Each
+    /// returns null after a parse failure, or the parsed envelope, whose state must still be
+    /// checked for 0.
     /// </summary>
     public class LightArrayMesMethod
     {

@@ -50,8 +50,7 @@ namespace MesServer
                 HttpListenerContext context;
                 try { context = listener.GetContext(); } catch (Exception) { return; }
                 string body = new StreamReader(context.Request.InputStream, Encoding.UTF8).ReadToEnd();
-                JObject reply;
-                lock (covers) reply = Answer(context.Request.Url.AbsolutePath, context.Request.QueryString, body);
+                JObject reply = Answer(context.Request.Url.AbsolutePath, context.Request.QueryString, body);
                 if (reply == null) context.Response.StatusCode = 404;
                 byte[] bytes = Encoding.UTF8.GetBytes(reply == null ? "" : reply.ToString());
                 context.Response.ContentType = "application/json; charset=utf-8";
