@@ -1,6 +1,7 @@
 ' Stand-in for the temperature measuring device on its COM port. Mono's SerialPort never raises
 ' DataReceived and no device is here, so this class takes System.IO.Ports.SerialPort's place in the
-' program and plays the device: COM1 is there with nothing on it, the device sits on COM3.
+' program and plays the device: COM1 is there with nothing on it, the device sits on COM3, and a
+' port that another port object holds open is busy.
 Namespace System.IO.Ports
     Public Class SerialDataReceivedEventArgs
         Inherits EventArgs
@@ -25,6 +26,7 @@ Namespace System.IO.Ports
         Private Messen As Boolean
         Private Abgleichwerte As Integer ' readings left in the running calibration
         Private Temperatur As Integer = 21
+        Private Shared ReadOnly Belegt As New List(Of String) ' ports open in this process
 
         Public Sub New(ByVal container As System.ComponentModel.IContainer)
             container.Add(Me)
@@ -34,6 +36,10 @@ Namespace System.IO.Ports
             If PortName <> "COM1" AndAlso PortName <> "COM3" Then
                 Throw New IOException("Der Port '" & PortName & "' existiert nicht.")
             End If
+            SyncLock Belegt
+                If Belegt.Contains(PortName) Then Throw New UnauthorizedAccessException("Zugriff auf den Port '" & PortName & "' verweigert.")
+                Belegt.Add(PortName)
+            End SyncLock
             Dim Nummer As Integer
             SyncLock Ausgang
                 Offen = True
@@ -49,7 +55,12 @@ Namespace System.IO.Ports
 
         Public Sub Close()
             SyncLock Ausgang
-                If Offen Then Console.WriteLine(PortName & " geschlossen")
+                If Offen Then
+                    Console.WriteLine(PortName & " geschlossen")
+                    SyncLock Belegt
+                        Belegt.Remove(PortName)
+                    End SyncLock
+                End If
                 Offen = False
                 Sitzung += 1
                 Geraet = False
@@ -71,6 +82,14 @@ Namespace System.IO.Ports
                 System.Threading.Monitor.PulseAll(Ausgang)
             End SyncLock
         End Sub
+
+        Public ReadOnly Property BytesToRead As Integer
+            Get
+                SyncLock Ausgang
+                    Return Eingang.Count
+                End SyncLock
+            End Get
+        End Property
 
         Public Function Read(ByVal buffer As Byte(), ByVal offset As Integer, ByVal count As Integer) As Integer
             SyncLock Ausgang
@@ -119,7 +138,8 @@ Namespace System.IO.Ports
         End Sub
 
         ' Sends the device's answers, and while it calibrates or measures a reading every 300 ms,
-        ' raising DataReceived once per byte on this worker thread, as the real port does.
+        ' raising DataReceived on this worker thread once for all bytes sent together, as the real
+        ' port does.
         Private Sub Senden(ByVal Nummer As Integer)
             Do
                 SyncLock Ausgang
@@ -138,7 +158,9 @@ Namespace System.IO.Ports
                         End If
                     End If
                     If Ausgang.Count = 0 Then Continue Do
-                    Eingang.Enqueue(Ausgang.Dequeue())
+                    Do While Ausgang.Count > 0
+                        Eingang.Enqueue(Ausgang.Dequeue())
+                    Loop
                 End SyncLock
                 RaiseEvent DataReceived(Me, New SerialDataReceivedEventArgs)
             Loop

@@ -31,11 +31,11 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' The port is opened before Excel starts. Excel is made visible but minimized so the sheet can
-    ''' be filled in the background.
+    ''' The port is opened before Excel starts; a port that is missing or busy only gives its
+    ''' message. Excel is made visible but minimized so the sheet can be filled in the background.
     ''' </summary>
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        SerialPort1.Open()
+        ComEinstellen(SerialPort1.PortName)
         Exl = CreateObject("Excel.Application")
         ArbMappe = Exl.Workbooks.Add
         Tabelle = ArbMappe.ActiveSheet
@@ -132,19 +132,24 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' SerialPort raises this event on a worker thread, not the UI thread. Each event reads only
-    ''' one byte, and while a measurement runs that byte is written straight into the sheet.
+    ''' SerialPort raises this event on a worker thread, not the UI thread. Each event reads all
+    ''' bytes that have arrived and hands them to the UI thread, where each one in turn becomes
+    ''' SerialData and, while a measurement runs, is written into the sheet.
     ''' </summary>
     Public Sub SerialPort1_DataReceived( _
     ByVal sender As Object, _
     ByVal e As System.IO.Ports.SerialDataReceivedEventArgs _
 ) Handles SerialPort1.DataReceived
-        Dim abyte(0) As Byte
-        SerialPort1.Read(abyte, 0, 1)
-        SerialData = CByte(abyte(0))
-        If MessungLaeuft = True Then
-            WarteMessungAbgeschlossen()
-        End If
+        Dim abyte(SerialPort1.BytesToRead - 1) As Byte
+        Dim Anzahl As Integer = SerialPort1.Read(abyte, 0, abyte.Length)
+        Me.BeginInvoke(New MethodInvoker(Sub()
+                                              For i As Integer = 0 To Anzahl - 1
+                                                  SerialData = CByte(abyte(i))
+                                                  If MessungLaeuft = True Then
+                                                      WarteMessungAbgeschlossen()
+                                                  End If
+                                              Next
+                                          End Sub))
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -427,14 +432,16 @@ Public Class Form1
             Tabelle.Cells(z + 15, 1).Value = z
             z = z + 1
         Loop
-        Graph = Tabelle.ChartObjects.add(150, 40, 800, 400).chart
-        Graph.ChartType = Excel.XlChartType.xlLine
-        ' The source range is B16 to B(y+15). For example, y = 3 gives B16:B18. With y = 0 the
-        ' range becomes B15:B16 and includes the header cell.
-        Graph.SetSourceData(Tabelle.Range("b16", Tabelle.Cells(y + 15, 2)))
-        Graph.HasLegend = False
-        Graph.HasTitle = True
-        Graph.ChartTitle.Text = "Sperrschichttemperatur"
+        ' The source range is B16 to B(y+15). For example, y = 3 gives B16:B18. With y = 0 there
+        ' is no reading, so no chart is drawn.
+        If y > 0 Then
+            Graph = Tabelle.ChartObjects.add(150, 40, 800, 400).chart
+            Graph.ChartType = Excel.XlChartType.xlLine
+            Graph.SetSourceData(Tabelle.Range("b16", Tabelle.Cells(y + 15, 2)))
+            Graph.HasLegend = False
+            Graph.HasTitle = True
+            Graph.ChartTitle.Text = "Sperrschichttemperatur"
+        End If
 
 
         MessageBox.Show("Excel hat die Daten aufbereitet und wir jetzt eingeblendet", "Daten aufbereitet", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

@@ -26,7 +26,10 @@ namespace MesLib
                 {
                     lock (_lock)
                     {
-                        instance = new LightArrayMes();
+                        if (instance == null)
+                        {
+                            instance = new LightArrayMes();
+                        }
                     }
                 }
                 return instance;
@@ -61,15 +64,15 @@ namespace MesLib
                     // The length is a byte count, not a character count. For example, two Chinese
                     // characters in UTF-8 take 6 bytes.
                     webReq.ContentLength = byteArray.Length;
-                    Stream newStream = webReq.GetRequestStream();
-                    newStream.Write(byteArray, 0, byteArray.Length);//写入参数
-                    newStream.Close();
-                    HttpWebResponse response = (HttpWebResponse)webReq.GetResponse();
-                    StreamReader sr = new StreamReader(response.GetResponseStream(), dataEncode);
-                    ret = sr.ReadToEnd();
-                    sr.Close();
-                    response.Close();
-                    newStream.Close();
+                    using (Stream newStream = webReq.GetRequestStream())
+                    {
+                        newStream.Write(byteArray, 0, byteArray.Length);//写入参数
+                    }
+                    using (HttpWebResponse response = (HttpWebResponse)webReq.GetResponse())
+                    using (StreamReader sr = new StreamReader(response.GetResponseStream(), dataEncode))
+                    {
+                        ret = sr.ReadToEnd();
+                    }
                 }
                 catch (Exception)
                 {
@@ -96,11 +99,14 @@ namespace MesLib
                 lock (_GetLock)
                 {
                     HttpWebRequest webRequest = (HttpWebRequest)WebRequest.Create(postUrl);
-                    HttpWebResponse webResponse = (HttpWebResponse)webRequest.GetResponse();
                     // No encoding is given, so the reader uses StreamReader's default UTF-8
                     // handling and ignores the response charset.
-                    string responseStr = new StreamReader(webResponse.GetResponseStream()).ReadToEnd();
-                    return responseStr;
+                    using (HttpWebResponse webResponse = (HttpWebResponse)webRequest.GetResponse())
+                    using (StreamReader reader = new StreamReader(webResponse.GetResponseStream()))
+                    {
+                        string responseStr = reader.ReadToEnd();
+                        return responseStr;
+                    }
                 }
             }
             catch

@@ -8,6 +8,7 @@ Public Class Form1Tests
 
     Private Sub Starten(ByVal Schritte As Action)
         Dim Fehler As Exception = Nothing
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim Ui As New Threading.Thread(
             Sub()
                 Dim Antworten As New Timer With {.Interval = 50}
@@ -111,6 +112,19 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub StartMitBelegtemComPort()
+        Starten(Sub()
+                    Dim Zweites As New MESLIB.Form1
+                    Zweites.Show() ' COM1 is held by the first window
+                    Assert.Equal("Fehler: COM1 nicht verfügbar", Meldungen.Single())
+                    Zweites.COM3ToolStripMenuItem.PerformClick()
+                    Warte(Function() Zweites.TextBox1.Text = "Messgerät erkannt, noch nicht verbunden", "Erkennung")
+                    Zweites.Close()
+                    Assert.Equal("Excel beendet", Zeilen().Last())
+                End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Connect()
         Starten(Sub()
                     Verbinden()
@@ -185,6 +199,18 @@ Public Class Form1Tests
                     Assert.Contains("Diagramm Titel = Sperrschichttemperatur", Ausgang)
                     Assert.Equal("Excel WindowState = xlMaximized", Ausgang.Last())
                     Assert.Equal("Messung beendet", Form.TextBox1.Text)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub VollesBlattStopptMessung()
+        Starten(Sub()
+                    Messen()
+                    GetType(MESLIB.Form1).GetField("y", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Form, 65000)
+                    WarteAufStatus("Messung beendet")
+                    Warte(Function() Meldungen.Count = 3, "Meldungen")
+                    Assert.Equal("Messung gestoppt: Excel-Speicherplatz voll!", Meldungen(0))
+                    Assert.Contains("Diagramm Quelle = B16:B65015", Zeilen())
                 End Sub)
     End Sub
 
