@@ -144,7 +144,7 @@ Public Class Form1
         Dim Anzahl As Integer = SerialPort1.Read(abyte, 0, abyte.Length)
         Me.BeginInvoke(New MethodInvoker(Sub()
                                               For i As Integer = 0 To Anzahl - 1
-                                                  SerialData = CByte(abyte(i))
+                                                  SerialData = abyte(i)
                                                   If MessungLaeuft = True Then
                                                       WarteMessungAbgeschlossen()
                                                   End If
@@ -184,10 +184,8 @@ Public Class Form1
                 ElseIf (SerialData = &HF4) Then 'Warte auf Start der Messung
                     WarteMessungStart()
                 ElseIf (SerialData > &H1) Then
-                    Dim SerialAngefordert As Byte
-                    SerialAngefordert = SerialData
                     If (AbgleichLaeuft = True) Then
-                        WarteAbgleichAbgeschlossen(SerialAngefordert)
+                        WarteAbgleichAbgeschlossen(SerialData)
                     End If
                 End If
             End If
@@ -503,12 +501,12 @@ Public Class Form1
     ''' be left closed.
     ''' </summary>
     Private Sub ComEinstellen(ByVal COMPort)
-        On Error GoTo L0
+        On Error GoTo NichtVerfuegbar
         SerialPort1.Close()
         SerialPort1.PortName = COMPort
         SerialPort1.Open()
         Exit Sub
-L0:
+NichtVerfuegbar:
         MessageBox.Show(COMPort + " nicht verfügbar", "Fehler", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
     End Sub
 End Class
