@@ -104,8 +104,7 @@ namespace MesLib
                     using (HttpWebResponse webResponse = (HttpWebResponse)webRequest.GetResponse())
                     using (StreamReader reader = new StreamReader(webResponse.GetResponseStream()))
                     {
-                        string responseStr = reader.ReadToEnd();
-                        return responseStr;
+                        return reader.ReadToEnd();
                     }
                 }
             }
